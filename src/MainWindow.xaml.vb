@@ -13,8 +13,7 @@ Public Class MainWindow
             Me.Left = My.Settings.WindowLeft
             Me.Height = My.Settings.WindowHeight
             Me.Width = My.Settings.WindowWidth
-            Dim n As New System.Globalization.CultureInfo(My.Settings.SCCulture)
-            rec1.SpellChecker.Culture = n
+            rec1.SpellChecker.Culture = New System.Globalization.CultureInfo(My.Settings.SCCulture)
             rec1.SpellChecker.SpellCheckMode = DevExpress.XtraSpellChecker.SpellCheckMode.AsYouType
 
             ' Element 0 is the executable path, so the file is element 1; any further arguments
