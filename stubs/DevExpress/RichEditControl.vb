@@ -14,9 +14,8 @@ Namespace DevExpress.XtraRichEdit
     Public Class RichEditControl
         Inherits RichTextBox
 
-        ' The file the document was loaded from or saved to, and its format; Nothing until then.
+        ' The file the document was loaded from or saved to; Nothing until then.
         Private documentPath As String
-        Private documentFormat As String
 
         Public Sub New()
             SpellChecker = New XtraSpellChecker.SpellChecker(Me)
@@ -37,18 +36,16 @@ Namespace DevExpress.XtraRichEdit
 
         ' A file that can't be read throws to the caller; RTF that can't be parsed raises InvalidFormatException.
         Public Sub LoadDocument(path As String)
-            Dim format As String = FormatOf(path)
             Using stream As New FileStream(path, FileMode.Open, FileAccess.Read)
                 Try
                     Dim range As New TextRange(Document.ContentStart, Document.ContentEnd)
-                    range.Load(stream, format)
+                    range.Load(stream, FormatOf(path))
                 Catch ex As ArgumentException
                     RaiseEvent InvalidFormatException(Me, New RichEditInvalidFormatExceptionEventArgs(ex))
                     Return
                 End Try
             End Using
             documentPath = path
-            documentFormat = format
             Modified = False
         End Sub
 
@@ -59,12 +56,11 @@ Namespace DevExpress.XtraRichEdit
                     .DefaultExt = ".rtf", .Filter = "Rich Text Format (*.rtf)|*.rtf|Text (*.txt)|*.txt"}
                 If Not dialog.ShowDialog().GetValueOrDefault() Then Return
                 documentPath = dialog.FileName
-                documentFormat = FormatOf(documentPath)
             End If
             Try
                 Using stream As New FileStream(documentPath, FileMode.Create)
                     Dim range As New TextRange(Document.ContentStart, Document.ContentEnd)
-                    range.Save(stream, documentFormat)
+                    range.Save(stream, FormatOf(documentPath))
                 End Using
                 Modified = False
             Catch ex As Exception
